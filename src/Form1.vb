@@ -18,6 +18,11 @@ Public Class Form1
         AddHandler MouseDown, AddressOf Form1_MouseDown
     End Sub
 
+    Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' The grab point, in the form's own coordinates.
+        MyOffSet = e.Location
+    End Sub
+
     Private Sub Form1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
         ' While the left button is held, the form follows the cursor minus MyOffSet, so the grab
         ' point stays under the cursor. The form has no border, so this drag is the only way to
