@@ -30,7 +30,7 @@ Public Class Form1
         If e.Button = Windows.Forms.MouseButtons.Left Then Location = New Point(System.Windows.Forms.Cursor.Position.X - MyOffSet.X, System.Windows.Forms.Cursor.Position.Y - MyOffSet.Y)
     End Sub
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        PictureBox6.Image = New Bitmap(path & "\media\info.jpg")
+        PictureBox6.Image = New Bitmap(path & "/media/info.jpg")
         Me.Icon = New Icon(path & "\media\icon.ico")
 
     End Sub
@@ -46,7 +46,7 @@ Public Class Form1
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
         ' The buttons are transparent picture boxes over the background image. Pressing shows the
         ' selected image, and releasing or clicking clears it so the background shows again.
-        PictureBox1.Image = New Bitmap(path & "\media\install_sel.jpg")
+        PictureBox1.Image = New Bitmap(path & "/media/install_sel.jpg")
     End Sub
 
 
@@ -59,7 +59,7 @@ Public Class Form1
     End Sub
 
     Private Sub PictureBox2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseDown
-        PictureBox2.Image = New Bitmap(path & "\media\cancel_sel.jpg")
+        PictureBox2.Image = New Bitmap(path & "/media/cancel_sel.jpg")
     End Sub
     Private Sub PictureBox2_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp
         PictureBox2.Image = Nothing
@@ -73,7 +73,7 @@ Public Class Form1
     End Sub
 
     Private Sub PictureBox3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseDown
-        PictureBox3.Image = New Bitmap(path & "\media\browse_sel.jpg")
+        PictureBox3.Image = New Bitmap(path & "/media/browse_sel.jpg")
     End Sub
 
     Private Sub PictureBox3_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseUp

@@ -1,0 +1,111 @@
+' The project's own test program: each test drives Form1 as a user does, through its events,
+' under Mono and an X server. The last line says how many passed and failed.
+Module Tests
+    Dim passed, failed As Integer
+
+    <STAThread()>
+    Sub Main()
+        Run("the start shows the form with its background, info strip and icon", AddressOf StartShowsForm)
+        Run("Cancel and the close target close the window", AddressOf CancelAndCloseClose)
+        Run("the minimize target minimizes the window", AddressOf MinimizeMinimizes)
+        Run("Install, Cancel and Browse show their pressed image until released", AddressOf PressedImages)
+        Run("a drag keeps the grab point under the cursor", AddressOf DragMovesForm)
+        Console.WriteLine(passed & " passed, " & failed & " failed")
+        If failed > 0 Then Environment.Exit(1)
+    End Sub
+
+    Sub Run(ByVal name As String, ByVal test As Action)
+        Try
+            test()
+            passed += 1
+            Console.WriteLine("ok   " & name)
+        Catch ex As Exception
+            failed += 1
+            Console.WriteLine("FAIL " & name & ": " & ex.GetBaseException().Message)
+        End Try
+    End Sub
+
+    Sub Check(ByVal condition As Boolean, ByVal what As String)
+        If Not condition Then Throw New Exception(what)
+    End Sub
+
+    ' Raises a control's event the way a user's action does, through its protected On... method.
+    Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {e})
+    End Sub
+
+    Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim limit As Date = Now.AddSeconds(10)
+        While Not condition() AndAlso Now < limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return condition()
+    End Function
+
+    Function Shown() As WindowsApplication1.Form1
+        Dim form As New WindowsApplication1.Form1()
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Sub StartShowsForm()
+        Dim app As Object = Activator.CreateInstance(GetType(WindowsApplication1.Form1).Assembly.GetType("WindowsApplication1.My.MyApplication"), True)
+        app.GetType().GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim form As Form = app.GetType().GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(app, Nothing)
+        Check(TypeOf form Is WindowsApplication1.Form1, "the main form is Form1")
+        form.Show()
+        Application.DoEvents()
+        Check(form.Text = "Livery Installer" AndAlso form.FormBorderStyle = FormBorderStyle.None, "a borderless Livery Installer")
+        Check(form.BackgroundImage.Size = New Size(354, 228), "the background")
+        Check(CType(form.Controls("PictureBox6"), PictureBox).Image.Size = New Size(348, 19), "the info strip")
+        Check(form.Icon IsNot New Form().Icon, "the icon")
+        form.Close()
+    End Sub
+
+    Sub CancelAndCloseClose()
+        For Each target As String In New String() {"PictureBox2", "PictureBox4"}
+            Dim form = Shown()
+            Raise(form.Controls(target), "OnClick", EventArgs.Empty)
+            Check(form.IsDisposed, target & " closes the window")
+        Next
+    End Sub
+
+    Sub MinimizeMinimizes()
+        Dim form = Shown()
+        Raise(form.Controls("PictureBox5"), "OnClick", EventArgs.Empty)
+        Check(WaitFor(Function() form.WindowState = FormWindowState.Minimized), "minimized")
+        form.Close()
+    End Sub
+
+    Sub PressedImages()
+        Dim form = Shown()
+        For Each target As String In New String() {"PictureBox1", "PictureBox2", "PictureBox3"}
+            Dim box = CType(form.Controls(target), PictureBox)
+            Raise(box, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+            Check(box.Image IsNot Nothing, target & " shows its pressed image")
+            Raise(box, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+            Check(box.Image Is Nothing, target & " clears it on release")
+        Next
+        form.Close()
+    End Sub
+
+    Sub DragMovesForm()
+        Dim form = Shown()
+        Dim start As Point = form.Location
+        Raise(form, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 40, 0))
+        Cursor.Position = New Point(start.X + 80, start.Y + 60)
+        Raise(form, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 80, 60, 0))
+        Check(form.Location = New Point(start.X + 30, start.Y + 20), "the grab point follows the cursor: " & form.Location.ToString())
+        Cursor.Position = New Point(start.X + 200, start.Y + 150)
+        Raise(form, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 170, 130, 0))
+        Check(form.Location = New Point(start.X + 30, start.Y + 20), "no button, no move")
+        form.Close()
+    End Sub
+
+
+
+
+
+End Module
