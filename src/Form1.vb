@@ -101,13 +101,13 @@ Public Class Form1
             Me.RichTextBox1.Text = sDir.ReadToEnd
             sDir.Close()
             Dim sDir2 As System.IO.StreamReader
-            sDir2 = New System.IO.StreamReader(path & "\Media\info.txt")
+            sDir2 = New System.IO.StreamReader(path & "\media\info.txt")
             Me.RichTextBox2.Text = sDir2.ReadToEnd
             sDir2.Close()
             ' TextBox1 is read-only and filled only here, after aircraft.cfg has been found and
             ' read.
             TextBox1.Text = FolderBrowserDialog1.SelectedPath
-            Dim sDir3 As New System.IO.StreamReader(path & "\Media\texture.txt")
+            Dim sDir3 As New System.IO.StreamReader(path & "\media\texture.txt")
             ' Only the first line of texture.txt is used, as the destination folder name for the
             ' moved textures.
             texture = sDir3.ReadLine

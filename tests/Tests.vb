@@ -2,6 +2,7 @@
 ' under Mono and an X server. The last line says how many passed and failed.
 Module Tests
     Dim passed, failed As Integer
+    Dim media As String = Path.Combine(Application.StartupPath, "media")
 
     <STAThread()>
     Sub Main()
@@ -10,6 +11,8 @@ Module Tests
         Run("the minimize target minimizes the window", AddressOf MinimizeMinimizes)
         Run("Install, Cancel and Browse show their pressed image until released", AddressOf PressedImages)
         Run("a drag keeps the grab point under the cursor", AddressOf DragMovesForm)
+        Run("Browse loads the aircraft folder", AddressOf BrowseLoadsFolder)
+        Run("Browse on a folder without aircraft.cfg warns", AddressOf BrowseWithoutCfgWarns)
         Console.WriteLine(passed & " passed, " & failed & " failed")
         If failed > 0 Then Environment.Exit(1)
     End Sub
@@ -34,6 +37,33 @@ Module Tests
         GetType(Control).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {e})
     End Sub
 
+    Function Member(ByVal form As Form, ByVal name As String) As Object
+        Return form.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form)
+    End Function
+
+    ' Runs the action while a timer answers every dialog that it opens with the dialog's OK
+    ' button, and returns the captions of those dialogs.
+    Function Answering(ByVal main As Form, ByVal action As Action) As List(Of String)
+        Dim captions As New List(Of String)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms
+                                       If open IsNot main AndAlso open.AcceptButton IsNot Nothing Then
+                                           captions.Add(open.Text)
+                                           open.AcceptButton.PerformClick()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+        Return captions
+    End Function
+
     Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
         Dim limit As Date = Now.AddSeconds(10)
         While Not condition() AndAlso Now < limit
@@ -48,6 +78,19 @@ Module Tests
         form.Show()
         Application.DoEvents()
         Return form
+    End Function
+
+    Function AircraftFolder(ByVal cfg As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        If cfg IsNot Nothing Then File.WriteAllText(Path.Combine(folder, "aircraft.cfg"), cfg)
+        Return folder
+    End Function
+
+    ' Browses to the folder through the Browse target and its dialog.
+    Function Browse(ByVal form As Form, ByVal folder As String) As List(Of String)
+        CType(Member(form, "_FolderBrowserDialog1"), FolderBrowserDialog).SelectedPath = folder
+        Return Answering(form, Sub() Raise(form.Controls("PictureBox3"), "OnClick", EventArgs.Empty))
     End Function
 
     Sub StartShowsForm()
@@ -104,7 +147,23 @@ Module Tests
         form.Close()
     End Sub
 
+    Sub BrowseLoadsFolder()
+        Dim folder As String = AircraftFolder("[fltsim.0]" & vbLf & "title=Stock" & vbLf)
+        Dim form = Shown()
+        Check(Browse(form, folder).SequenceEqual({"Browse For Folder"}), "only the folder dialog opens")
+        Check(form.Controls("TextBox1").Text = folder, "TextBox1 shows the folder")
+        Check(form.Controls("RichTextBox1").Text = "[fltsim.0]" & vbLf & "title=Stock" & vbLf, "the config is loaded")
+        Check(form.Controls("RichTextBox2").Text = File.ReadAllText(Path.Combine(media, "info.txt")), "the section body is loaded")
+        Check(Member(form, "texture") = "texture.X", "the texture folder name is the first line of texture.txt")
+        form.Close()
+    End Sub
 
+    Sub BrowseWithoutCfgWarns()
+        Dim form = Shown()
+        Check(Browse(form, AircraftFolder(Nothing)).SequenceEqual({"Browse For Folder", "Aircraft Cfg"}), "the message")
+        Check(form.Controls("TextBox1").Text = "", "TextBox1 stays empty")
+        form.Close()
+    End Sub
 
 
 
