@@ -116,6 +116,7 @@ Partial Class Form1
         Me.RichTextBox1.Size = New System.Drawing.Size(12, 10)
         Me.RichTextBox1.TabIndex = 7
         Me.RichTextBox1.Text = ""
+        Me.RichTextBox1.WordWrap = False
         '
         'RichTextBox2
         '

@@ -13,6 +13,9 @@ Module Tests
         Run("a drag keeps the grab point under the cursor", AddressOf DragMovesForm)
         Run("Browse loads the aircraft folder", AddressOf BrowseLoadsFolder)
         Run("Browse on a folder without aircraft.cfg warns", AddressOf BrowseWithoutCfgWarns)
+        Run("Install adds the next section and the textures", AddressOf InstallAddsRepaint)
+        Run("Install numbers 1000 with no section and past a two-digit one", AddressOf InstallNumbering)
+        Run("Install with no folder browsed warns and writes nothing", AddressOf InstallWithoutFolderWarns)
         Console.WriteLine(passed & " passed, " & failed & " failed")
         If failed > 0 Then Environment.Exit(1)
     End Sub
@@ -93,6 +96,25 @@ Module Tests
         Return Answering(form, Sub() Raise(form.Controls("PictureBox3"), "OnClick", EventArgs.Empty))
     End Function
 
+    ' Browses to a new aircraft folder holding cfg, installs, and returns the saved aircraft.cfg.
+    ' The texture folder that the install moved goes back to media afterwards.
+    Function Install(ByVal cfg As String, ByVal messages As List(Of String), ByRef folder As String) As String
+        folder = AircraftFolder(cfg)
+        Dim form = Shown()
+        Browse(form, folder)
+        messages.AddRange(Answering(form, Sub()
+                                              Raise(form.Controls("PictureBox1"), "OnClick", EventArgs.Empty)
+                                              WaitFor(Function() form.IsDisposed)
+                                          End Sub))
+        Check(form.IsDisposed, "the form closes after the install")
+        Return File.ReadAllText(Path.Combine(folder, "aircraft.cfg"))
+    End Function
+
+    Sub PutTexturesBack(ByVal folder As String)
+        Dim moved As String = Path.Combine(folder, "texture.X")
+        If Directory.Exists(moved) Then Directory.Move(moved, Path.Combine(media, "texture", "repaint"))
+    End Sub
+
     Sub StartShowsForm()
         Dim app As Object = Activator.CreateInstance(GetType(WindowsApplication1.Form1).Assembly.GetType("WindowsApplication1.My.MyApplication"), True)
         app.GetType().GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
@@ -165,6 +187,40 @@ Module Tests
         form.Close()
     End Sub
 
+    Sub InstallAddsRepaint()
+        Dim cfg As String = "[fltsim.0]" & vbLf & "title=A" & vbLf & "[fltsim.1]" & vbLf & "title=B" & vbLf & "[fltsim.2]" & vbLf & "title=C" & vbLf
+        Dim messages As New List(Of String), folder As String = Nothing
+        Try
+            Dim saved As String = Install(cfg, messages, folder)
+            Dim body As String = File.ReadAllText(Path.Combine(media, "info.txt"))
+            Check(saved = cfg & vbLf & "[fltsim.3]" & vbLf & body & vbLf, "the saved aircraft.cfg: " & saved)
+            Check(File.Exists(Path.Combine(folder, "texture.X", "texture.bmp")), "the texture folder stands in the aircraft folder")
+            Check(Not Directory.Exists(Path.Combine(media, "texture", "repaint")), "the texture folder is moved")
+            Check(messages.SequenceEqual({"Repaint Installed"}), "the success message")
+        Finally
+            PutTexturesBack(folder)
+        End Try
+    End Sub
 
+    Sub InstallNumbering()
+        For Each example As String() In New String()() {New String() {"title=None", "[fltsim.1000]"},
+                                                          New String() {"[fltsim.9]" & vbLf & "[fltsim.12]", "[fltsim.13]"}}
+            Dim folder As String = Nothing
+            Try
+                Dim saved As String = Install(example(0) & vbLf, New List(Of String), folder)
+                Check(saved.StartsWith(example(0) & vbLf & vbLf & example(1) & vbLf), example(1) & " after " & example(0) & ": " & saved)
+            Finally
+                PutTexturesBack(folder)
+            End Try
+        Next
+    End Sub
 
+    Sub InstallWithoutFolderWarns()
+        Dim form = Shown()
+        Dim messages = Answering(form, Sub() Raise(form.Controls("PictureBox1"), "OnClick", EventArgs.Empty))
+        Check(messages.SequenceEqual({"Aircraft Folder"}), "the message")
+        Check(Not CType(Member(form, "_BackgroundWorker1"), ComponentModel.BackgroundWorker).IsBusy, "no worker started")
+        Check(Directory.Exists(Path.Combine(media, "texture", "repaint")), "nothing moved")
+        form.Close()
+    End Sub
 End Module
