@@ -121,7 +121,7 @@ Public Class Form1
     End Sub
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         ' This runs on a worker thread. The config text and save are handled in
-        ' RunWorkerCompleted, which runs after every folder move has been attempted.
+        ' RunWorkerCompleted, which runs after the folder moves, or after the first that fails.
         Dim targetFolder As String = FolderBrowserDialog1.SelectedPath
         Dim directory As String
         For Each foundDirectory As String In My.Computer.FileSystem.GetDirectories( _
@@ -136,6 +136,8 @@ Public Class Form1
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        ' A failed folder move leaves aircraft.cfg as it was and the form open.
+        If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Exclamation, "Repaint Not Installed") : Exit Sub
         ' Each check overwrites the last, so value ends as the highest N from 0 to 100 whose text
         ' "fltsim.N" appears anywhere. Matching is by substring, so "fltsim.1" also matches when
         ' only "fltsim.10" or "fltsim.100" is present. For example, sections 0, 1 and 2 give value

@@ -15,6 +15,7 @@ Module Tests
         Run("Browse on a folder without aircraft.cfg warns", AddressOf BrowseWithoutCfgWarns)
         Run("Install adds the next section and the textures", AddressOf InstallAddsRepaint)
         Run("Install numbers 1000 with no section and past a two-digit one", AddressOf InstallNumbering)
+        Run("Install reports a texture move that fails and leaves aircraft.cfg", AddressOf InstallFailureReported)
         Run("Install with no folder browsed warns and writes nothing", AddressOf InstallWithoutFolderWarns)
         Console.WriteLine(passed & " passed, " & failed & " failed")
         If failed > 0 Then Environment.Exit(1)
@@ -213,6 +214,23 @@ Module Tests
                 PutTexturesBack(folder)
             End Try
         Next
+    End Sub
+
+    ' Installing into a folder that already holds the repaint's textures: the move fails.
+    Sub InstallFailureReported()
+        Dim folder As String = AircraftFolder("[fltsim.0]" & vbLf)
+        Directory.CreateDirectory(Path.Combine(folder, "texture.X"))
+        File.WriteAllText(Path.Combine(folder, "texture.X", "texture.bmp"), "")
+        Dim form = Shown()
+        Browse(form, folder)
+        Dim worker = CType(Member(form, "_BackgroundWorker1"), ComponentModel.BackgroundWorker)
+        Dim messages = Answering(form, Sub()
+                                           Raise(form.Controls("PictureBox1"), "OnClick", EventArgs.Empty)
+                                           WaitFor(Function() Not worker.IsBusy)
+                                       End Sub)
+        Check(messages.SequenceEqual({"Repaint Not Installed"}), "the message: " & String.Join(", ", messages))
+        Check(File.ReadAllText(Path.Combine(folder, "aircraft.cfg")) = "[fltsim.0]" & vbLf AndAlso Not form.IsDisposed, "aircraft.cfg unchanged, the form open")
+        form.Close()
     End Sub
 
     Sub InstallWithoutFolderWarns()
