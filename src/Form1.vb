@@ -9,7 +9,7 @@ Public Class Form1
     ''' </summary>
     Dim path As String = Application.StartupPath
     Dim MyOffSet As Point
-    Dim value As Integer = 999
+    Dim value As Integer = -1
     Dim length As Integer
     Dim texture As String
 
@@ -139,9 +139,12 @@ Public Class Form1
         ' A failed folder move leaves aircraft.cfg as it was and the form open.
         If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Exclamation, "Repaint Not Installed") : Exit Sub
         ' Each check overwrites the last, so value ends as the highest N from 0 to 100 whose text
-        ' "fltsim.N" appears anywhere. Matching is by substring, so "fltsim.1" also matches when
-        ' only "fltsim.10" or "fltsim.100" is present. For example, sections 0, 1 and 2 give value
-        ' 2.
+        ' "fltsim.N" appears anywhere, in any casing: the checks run on a lower-case copy of the
+        ' text, and the text is put back after them. Matching is by substring, so "fltsim.1" also
+        ' matches when only "fltsim.10" or "fltsim.100" is present. For example, sections 0, 1 and
+        ' 2 give value 2.
+        Dim cfg As String = RichTextBox1.Text
+        RichTextBox1.Text = cfg.ToLower
         If RichTextBox1.Text.Contains("fltsim.0") Then value = 0
         If RichTextBox1.Text.Contains("fltsim.1") Then value = 1
         If RichTextBox1.Text.Contains("fltsim.2") Then value = 2
@@ -243,12 +246,13 @@ Public Class Form1
         If RichTextBox1.Text.Contains("fltsim.98") Then value = 98
         If RichTextBox1.Text.Contains("fltsim.99") Then value = 99
         If RichTextBox1.Text.Contains("fltsim.100") Then value = 100
+        RichTextBox1.Text = cfg
         length = RichTextBox1.Text.Length
         RichTextBox1.SelectionStart = length
         RichTextBox1.AppendText(Environment.NewLine)
         ' The new section number is one past the highest found. Sections 0 to 2 give [fltsim.3].
-        ' If no "fltsim.N" appears, value keeps its prior value, initially 999, giving
-        ' [fltsim.1000]. The checks stop at 100, so 101 is the highest number reached from a
+        ' If no "fltsim.N" appears, value keeps its prior value, initially -1, giving
+        ' [fltsim.0]. The checks stop at 100, so 101 is the highest number reached from a
         ' match.
         RichTextBox1.AppendText("[fltsim." & (value + 1) & "]")
         RichTextBox1.AppendText(Environment.NewLine)

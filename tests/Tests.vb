@@ -14,7 +14,7 @@ Module Tests
         Run("Browse loads the aircraft folder", AddressOf BrowseLoadsFolder)
         Run("Browse on a folder without aircraft.cfg warns", AddressOf BrowseWithoutCfgWarns)
         Run("Install adds the next section and the textures", AddressOf InstallAddsRepaint)
-        Run("Install numbers 1000 with no section and past a two-digit one", AddressOf InstallNumbering)
+        Run("Install numbers 0 with no section, past a two-digit one and in any casing", AddressOf InstallNumbering)
         Run("Install reports a texture move that fails and leaves aircraft.cfg", AddressOf InstallFailureReported)
         Run("Install with no folder browsed warns and writes nothing", AddressOf InstallWithoutFolderWarns)
         Console.WriteLine(passed & " passed, " & failed & " failed")
@@ -204,8 +204,9 @@ Module Tests
     End Sub
 
     Sub InstallNumbering()
-        For Each example As String() In New String()() {New String() {"title=None", "[fltsim.1000]"},
-                                                          New String() {"[fltsim.9]" & vbLf & "[fltsim.12]", "[fltsim.13]"}}
+        For Each example As String() In New String()() {New String() {"title=None", "[fltsim.0]"},
+                                                          New String() {"[fltsim.9]" & vbLf & "[fltsim.12]", "[fltsim.13]"},
+                                                          New String() {"[FLTSIM.0]" & vbLf & "[FltSim.1]", "[fltsim.2]"}}
             Dim folder As String = Nothing
             Try
                 Dim saved As String = Install(example(0) & vbLf, New List(Of String), folder)
