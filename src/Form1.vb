@@ -112,7 +112,9 @@ Public Class Form1
             ' moved textures.
             texture = sDir3.ReadLine
             sDir3.Close()
-        Else : MsgBox("The aircraft.cfg can not be located", MsgBoxStyle.Exclamation, "Aircraft Cfg")
+            ' Without aircraft.cfg the folder is not taken, and the dialog goes back to the folder
+            ' that TextBox1 shows, where the install goes.
+        Else : FolderBrowserDialog1.SelectedPath = TextBox1.Text : MsgBox("The aircraft.cfg can not be located", MsgBoxStyle.Exclamation, "Aircraft Cfg")
         End If
     End Sub
     Private Sub write()

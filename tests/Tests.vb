@@ -97,12 +97,14 @@ Module Tests
         Return Answering(form, Sub() Raise(form.Controls("PictureBox3"), "OnClick", EventArgs.Empty))
     End Function
 
-    ' Browses to a new aircraft folder holding cfg, installs, and returns the saved aircraft.cfg.
-    ' The texture folder that the install moved goes back to media afterwards.
-    Function Install(ByVal cfg As String, ByVal messages As List(Of String), ByRef folder As String) As String
+    ' Browses to a new aircraft folder holding cfg, and to thenBrowsed if given, installs, and
+    ' returns the saved aircraft.cfg. The texture folder that the install moved goes back to
+    ' media afterwards.
+    Function Install(ByVal cfg As String, ByVal messages As List(Of String), ByRef folder As String, Optional ByVal thenBrowsed As String = Nothing) As String
         folder = AircraftFolder(cfg)
         Dim form = Shown()
         Browse(form, folder)
+        If thenBrowsed IsNot Nothing Then Browse(form, thenBrowsed)
         messages.AddRange(Answering(form, Sub()
                                               Raise(form.Controls("PictureBox1"), "OnClick", EventArgs.Empty)
                                               WaitFor(Function() form.IsDisposed)
@@ -186,6 +188,15 @@ Module Tests
         Check(Browse(form, AircraftFolder(Nothing)).SequenceEqual({"Browse For Folder", "Aircraft Cfg"}), "the message")
         Check(form.Controls("TextBox1").Text = "", "TextBox1 stays empty")
         form.Close()
+        ' After a folder was taken, one without aircraft.cfg leaves the install going to the first.
+        Dim empty As String = AircraftFolder(Nothing), folder As String = Nothing
+        Try
+            Check(Install("[fltsim.0]" & vbLf, New List(Of String), folder, empty).Contains("[fltsim.1]"), "the taken folder gets the section")
+            Check(Directory.GetFileSystemEntries(empty).Length = 0, "the other folder gets nothing")
+        Finally
+            PutTexturesBack(folder)
+            PutTexturesBack(empty)
+        End Try
     End Sub
 
     Sub InstallAddsRepaint()
