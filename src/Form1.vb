@@ -118,8 +118,9 @@ Public Class Form1
         End If
     End Sub
     Private Sub write()
-        ' RunWorkerAsync throws if the worker is still busy from an earlier start.
-        BackgroundWorker1.RunWorkerAsync()
+        ' A click while the worker is still busy from an earlier start is ignored, as
+        ' RunWorkerAsync would throw.
+        If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
     End Sub
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         ' This runs on a worker thread. The config text and save are handled in
