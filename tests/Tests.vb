@@ -105,12 +105,18 @@ Module Tests
         Dim form = Shown()
         Browse(form, folder)
         If thenBrowsed IsNot Nothing Then Browse(form, thenBrowsed)
-        messages.AddRange(Answering(form, Sub()
-                                              Raise(form.Controls("PictureBox1"), "OnClick", EventArgs.Empty)
-                                              WaitFor(Function() form.IsDisposed)
-                                          End Sub))
+        messages.AddRange(ClickInstall(form))
         Check(form.IsDisposed, "the form closes after the install")
         Return File.ReadAllText(Path.Combine(folder, "aircraft.cfg"))
+    End Function
+
+    ' Clicks Install, answers its messages until the worker is done, and returns their captions.
+    Function ClickInstall(ByVal form As Form) As List(Of String)
+        Dim worker = CType(Member(form, "_BackgroundWorker1"), ComponentModel.BackgroundWorker)
+        Return Answering(form, Sub()
+                                   Raise(form.Controls("PictureBox1"), "OnClick", EventArgs.Empty)
+                                   WaitFor(Function() Not worker.IsBusy)
+                               End Sub)
     End Function
 
     Sub PutTexturesBack(ByVal folder As String)
@@ -235,11 +241,7 @@ Module Tests
         File.WriteAllText(Path.Combine(folder, "texture.X", "texture.bmp"), "")
         Dim form = Shown()
         Browse(form, folder)
-        Dim worker = CType(Member(form, "_BackgroundWorker1"), ComponentModel.BackgroundWorker)
-        Dim messages = Answering(form, Sub()
-                                           Raise(form.Controls("PictureBox1"), "OnClick", EventArgs.Empty)
-                                           WaitFor(Function() Not worker.IsBusy)
-                                       End Sub)
+        Dim messages = ClickInstall(form)
         Check(messages.SequenceEqual({"Repaint Not Installed"}), "the message: " & String.Join(", ", messages))
         Check(File.ReadAllText(Path.Combine(folder, "aircraft.cfg")) = "[fltsim.0]" & vbLf AndAlso Not form.IsDisposed, "aircraft.cfg unchanged, the form open")
         form.Close()
