@@ -94,24 +94,24 @@ Public Class Form1
 
     Private Sub read()
         If File.Exists(FolderBrowserDialog1.SelectedPath & "\aircraft.cfg") Then
-            Dim sDir As System.IO.StreamReader
-            sDir = New System.IO.StreamReader(FolderBrowserDialog1.SelectedPath & "\aircraft.cfg")
+            Dim cfgReader As System.IO.StreamReader
+            cfgReader = New System.IO.StreamReader(FolderBrowserDialog1.SelectedPath & "\aircraft.cfg")
             ' The aircraft config goes into the hidden RichTextBox1 and the shipped section body
             ' into RichTextBox2. Both stay in memory until the install completes.
-            Me.RichTextBox1.Text = sDir.ReadToEnd
-            sDir.Close()
-            Dim sDir2 As System.IO.StreamReader
-            sDir2 = New System.IO.StreamReader(path & "\media\info.txt")
-            Me.RichTextBox2.Text = sDir2.ReadToEnd
-            sDir2.Close()
+            Me.RichTextBox1.Text = cfgReader.ReadToEnd
+            cfgReader.Close()
+            Dim infoReader As System.IO.StreamReader
+            infoReader = New System.IO.StreamReader(path & "\media\info.txt")
+            Me.RichTextBox2.Text = infoReader.ReadToEnd
+            infoReader.Close()
             ' TextBox1 is read-only and filled only here, after aircraft.cfg has been found and
             ' read.
             TextBox1.Text = FolderBrowserDialog1.SelectedPath
-            Dim sDir3 As New System.IO.StreamReader(path & "\media\texture.txt")
+            Dim textureReader As New System.IO.StreamReader(path & "\media\texture.txt")
             ' Only the first line of texture.txt is used, as the destination folder name for the
             ' moved textures.
-            texture = sDir3.ReadLine
-            sDir3.Close()
+            texture = textureReader.ReadLine
+            textureReader.Close()
             ' Without aircraft.cfg the folder is not taken, and the dialog goes back to the folder
             ' that TextBox1 shows, where the install goes.
         Else : FolderBrowserDialog1.SelectedPath = TextBox1.Text : MsgBox("The aircraft.cfg can not be located", MsgBoxStyle.Exclamation, "Aircraft Cfg")
