@@ -10,7 +10,6 @@ Public Class Form1
     Dim path As String = Application.StartupPath
     Dim MyOffSet As Point
     Dim value As Integer = -1
-    Dim length As Integer
     Dim texture As String
 
     Public Sub New()
@@ -126,14 +125,12 @@ Public Class Form1
         ' This runs on a worker thread. The config text and save are handled in
         ' RunWorkerCompleted, which runs after the folder moves, or after the first that fails.
         Dim targetFolder As String = FolderBrowserDialog1.SelectedPath
-        Dim directory As String
         For Each foundDirectory As String In My.Computer.FileSystem.GetDirectories( _
                 path & "\media\texture\")
-            directory = foundDirectory
             ' Every folder found under media\texture gets the same destination, the aircraft
             ' folder plus the first line of texture.txt. The folders are moved, not copied, so
             ' they are gone from the installer's media folder afterwards.
-            My.Computer.FileSystem.MoveDirectory(directory, targetFolder & "\" & texture)
+            My.Computer.FileSystem.MoveDirectory(foundDirectory, targetFolder & "\" & texture)
         Next foundDirectory
 
     End Sub
@@ -250,8 +247,7 @@ Public Class Form1
         If RichTextBox1.Text.Contains("fltsim.99") Then value = 99
         If RichTextBox1.Text.Contains("fltsim.100") Then value = 100
         RichTextBox1.Text = cfg
-        length = RichTextBox1.Text.Length
-        RichTextBox1.SelectionStart = length
+        RichTextBox1.SelectionStart = RichTextBox1.Text.Length
         RichTextBox1.AppendText(Environment.NewLine)
         ' The new section number is one past the highest found. Sections 0 to 2 give [fltsim.3].
         ' If no "fltsim.N" appears, value keeps its prior value, initially -1, giving
