@@ -1,5 +1,5 @@
 Namespace My
-    ' The start: My.MyApplication makes Form1 the main form.
+    ' My.MyApplication makes Form1 the main form when the program starts.
     Partial Friend Class MyApplication
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.WindowsApplication1.Form1
